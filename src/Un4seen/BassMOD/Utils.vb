@@ -200,9 +200,10 @@ Namespace Un4seen.BassMOD
 						Exit While
 					End If
 					tmp.Add(str)
-					' Steps past the characters and their terminator at one byte per character;
-					' ToInt64 keeps the arithmetic whole for 64-bit addresses.
-					pointer = New IntPtr(pointer.ToInt64() + str.Length + 1)
+					' Steps past the string's bytes and their terminator; the byte count is read
+					' from memory, as a multi-byte ANSI code page (UTF-8) has fewer characters
+					' than bytes. ToInt64 keeps the arithmetic whole for 64-bit addresses.
+					pointer = New IntPtr(pointer.ToInt64() + NullTermByteCount(pointer) + 1)
 				End While
 				If tmp.Count > 0 Then
 					Return DirectCast(tmp.ToArray(GetType(String)), String())
@@ -224,16 +225,17 @@ Namespace Un4seen.BassMOD
 				Dim utf As New UTF8Encoding()
 				Dim str As String = String.Empty
 				While True
-					' The ANSI read only locates the zero terminator, and its Length sets how many
-					' bytes to copy.
+					' The ANSI read only tells whether the block has ended; the bytes up to the
+					' zero terminator set how many bytes to copy.
 					str = Marshal.PtrToStringAnsi(pointer)
 					If str.Length = 0 Then
 						Exit While
 					End If
-					Dim _ansi As Byte() = New Byte(str.Length - 1) {}
+					Dim length As Integer = NullTermByteCount(pointer)
+					Dim _ansi As Byte() = New Byte(length - 1) {}
 					' The copy must happen before the pointer moves on in the next step.
-					Marshal.Copy(pointer, _ansi, 0, str.Length)
-					pointer = New IntPtr(pointer.ToInt64() + str.Length + 1)
+					Marshal.Copy(pointer, _ansi, 0, length)
+					pointer = New IntPtr(pointer.ToInt64() + length + 1)
 					' Decoding the copied bytes as UTF-8 replaces the ANSI text, turning
 					' multi-byte sequences into single characters.
 					str = utf.GetString(_ansi)
@@ -245,6 +247,17 @@ Namespace Un4seen.BassMOD
 				Return Nothing
 			End If
 			Return Nothing
+		End Function
+
+		''' <summary>
+		''' Count the bytes of a native zero-terminated string, without its terminator.
+		''' </summary>
+		Private Shared Function NullTermByteCount(pointer As IntPtr) As Integer
+			Dim count As Integer = 0
+			While Marshal.ReadByte(pointer, count) <> 0
+				count += 1
+			End While
+			Return count
 		End Function
 
 		''' <summary>
