@@ -144,10 +144,9 @@ Namespace Un4seen.BassMOD
 		Public Shared Function IntAsStringAnsi(dWord As Integer) As String
 			' Widens the 32-bit value to a pointer; unlike IntPtrAsStringAnsi, there is no zero
 			' check before reading.
-			Dim tmp As IntPtr = New IntPtr(dWord)
 			' Reads bytes up to the first zero byte and decodes them with the system ANSI code
 			' page.
-			Return Marshal.PtrToStringAnsi(tmp)
+			Return Marshal.PtrToStringAnsi(New IntPtr(dWord))
 		End Function
 
 		''' <summary>
@@ -169,8 +168,7 @@ Namespace Un4seen.BassMOD
 		''' <param name="dWord">32-bit value of the native string pointer.</param>
 		Public Shared Function IntAsStringUnicode(dWord As Integer) As String
 			' Same as IntAsStringAnsi, but reads UTF-16 characters up to a two-byte zero.
-			Dim tmp As IntPtr = New IntPtr(dWord)
-			Return Marshal.PtrToStringUni(tmp)
+			Return Marshal.PtrToStringUni(New IntPtr(dWord))
 		End Function
 
 		''' <summary>
