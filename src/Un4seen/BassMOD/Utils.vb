@@ -191,20 +191,20 @@ Namespace Un4seen.BassMOD
 			' string, which is a double zero. The bytes "ab\0c\0\0" give {"ab", "c"}. A zero
 			' pointer, or a block that starts with a zero, gives Nothing, never an empty array.
 			If pointer <> IntPtr.Zero Then
-				Dim tmp As New ArrayList()
+				Dim strings As New ArrayList()
 				While True
 					Dim str As String = Marshal.PtrToStringAnsi(pointer)
 					If str.Length = 0 Then
 						Exit While
 					End If
-					tmp.Add(str)
+					strings.Add(str)
 					' Steps past the string's bytes and their terminator; the byte count is read
 					' from memory, as a multi-byte ANSI code page (UTF-8) has fewer characters
 					' than bytes. ToInt64 keeps the arithmetic whole for 64-bit addresses.
 					pointer = New IntPtr(pointer.ToInt64() + NullTermByteCount(pointer) + 1)
 				End While
-				If tmp.Count > 0 Then
-					Return DirectCast(tmp.ToArray(GetType(String)), String())
+				If strings.Count > 0 Then
+					Return DirectCast(strings.ToArray(GetType(String)), String())
 				End If
 				Return Nothing
 			End If
@@ -219,7 +219,7 @@ Namespace Un4seen.BassMOD
 			' Same walk as the ANSI version, but each string's raw bytes are decoded again as
 			' UTF-8.
 			If pointer <> IntPtr.Zero Then
-				Dim tmp As New ArrayList()
+				Dim strings As New ArrayList()
 				Dim utf As New UTF8Encoding()
 				Dim str As String = String.Empty
 				While True
@@ -230,17 +230,17 @@ Namespace Un4seen.BassMOD
 						Exit While
 					End If
 					Dim length As Integer = NullTermByteCount(pointer)
-					Dim _ansi As Byte() = New Byte(length - 1) {}
+					Dim bytes As Byte() = New Byte(length - 1) {}
 					' The copy must happen before the pointer moves on in the next step.
-					Marshal.Copy(pointer, _ansi, 0, length)
+					Marshal.Copy(pointer, bytes, 0, length)
 					pointer = New IntPtr(pointer.ToInt64() + length + 1)
 					' Decoding the copied bytes as UTF-8 replaces the ANSI text, turning
 					' multi-byte sequences into single characters.
-					str = utf.GetString(_ansi)
-					tmp.Add(str)
+					str = utf.GetString(bytes)
+					strings.Add(str)
 				End While
-				If tmp.Count > 0 Then
-					Return DirectCast(tmp.ToArray(GetType(String)), String())
+				If strings.Count > 0 Then
+					Return DirectCast(strings.ToArray(GetType(String)), String())
 				End If
 				Return Nothing
 			End If
@@ -265,19 +265,19 @@ Namespace Un4seen.BassMOD
 		Public Shared Function IntPtrToArrayNullTermUnicode(pointer As IntPtr) As String()
 			' size of a unicode char
 			If pointer <> IntPtr.Zero Then
-				Dim tmp As New ArrayList()
+				Dim strings As New ArrayList()
 				While True
 					Dim str As String = Marshal.PtrToStringUni(pointer)
 					If str.Length = 0 Then
 						Exit While
 					End If
-					tmp.Add(str)
+					strings.Add(str)
 					' Advances two bytes per UTF-16 character plus the two-byte terminator, so
 					' "ab" moves the pointer 6 bytes.
 					pointer = New IntPtr(pointer.ToInt64() + 2 * str.Length + 2)
 				End While
-				If tmp.Count > 0 Then
-					Return DirectCast(tmp.ToArray(GetType(String)), String())
+				If strings.Count > 0 Then
+					Return DirectCast(strings.ToArray(GetType(String)), String())
 				End If
 				Return Nothing
 			End If
