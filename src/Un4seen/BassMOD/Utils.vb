@@ -263,7 +263,6 @@ Namespace Un4seen.BassMOD
 		''' </summary>
 		''' <param name="pointer">unmanaged array pointer containing the null-terminated strings</param>
 		Public Shared Function IntPtrToArrayNullTermUnicode(pointer As IntPtr) As String()
-			' size of a unicode char
 			If pointer <> IntPtr.Zero Then
 				Dim strings As New ArrayList()
 				While True
